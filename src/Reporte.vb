@@ -2,7 +2,7 @@ Imports System.Web.HttpContext
 
 Public Class Reporte
 
-	Private Shared TextoOTCabecera As String = ""
+	Private Const TextoOTCabecera As String = "TextoOTCabecera"
 
 	''' <summary>
 	''' The session value has the form "name.value|name.value"; for example, "orden.2|tipo.5" asked
@@ -29,10 +29,10 @@ salir:
 
 	Public Shared Function GetItemValue(ByVal ReportItems As Object, ByVal item As String) As String
 
-		If TextoOTCabecera = "" Then
-			TextoOTCabecera = ReportItems(item).Value.ToString
+		If Current.Items(TextoOTCabecera) = "" Then
+			Current.Items(TextoOTCabecera) = ReportItems(item).Value.ToString
 		End If
-		Return TextoOTCabecera
+		Return Current.Items(TextoOTCabecera)
 
 	End Function
 

@@ -71,6 +71,7 @@ Public Class EjemploTests : Implements IClassFixture(Of Servidor)
     Public Sub ClicMuestraElReporte()
         Assert.Contains("opcion=5 imagen=http://127.0.0.1:8080/images/reportes/logo.jpg cabecera=OT 9",
             Clic("guardar", "orden.2|tipo.5", "tipo", "OT 9"))
+        Assert.Contains("cabecera=OT 10", Clic("guardar", "orden.2|tipo.5", "tipo", "OT 10"))
     End Sub
 
     <Fact>

@@ -26,11 +26,14 @@ Public Class ReporteTests
     End Sub
 
     <Fact>
-    Public Sub GetItemValueGuardaElPrimerValor()
+    Public Sub GetItemValueGuardaElPrimerValorDeLaPeticion()
+        Sesion(Nothing)
         Dim items As New ReportItems From {{"cabecera", New ReportItem With {.Value = "OT 7"}}}
         Assert.Equal("OT 7", Reporte.GetItemValue(items, "cabecera"))
         items("cabecera").Value = "OT 8"
         Assert.Equal("OT 7", Reporte.GetItemValue(items, "cabecera"))
+        Sesion(Nothing)
+        Assert.Equal("OT 8", Reporte.GetItemValue(items, "cabecera"))
     End Sub
 
 End Class
