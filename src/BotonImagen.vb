@@ -70,14 +70,10 @@ Public Class BotonImagen : Inherits ImageButton
         If Me.ToolTip = "" Then
 
 
-            Dim cadena As String = "/"
-
             ' The tooltip key is the image file name without its extension; for example,
             ' ".../botones/guardar.gif" gives "guardar".
-            Dim name As String = Me.ImageUrl.Split("/")(Me.ImageUrl.Split("/").Length - 1).Split(".")(0)
-
             'evitar que se repita codigo
-            Imagen = name
+            Imagen = Me.ImageUrl.Split("/")(Me.ImageUrl.Split("/").Length - 1).Split(".")(0)
 
             Dim rm As New ResourceManager("Resources.res_botones", System.Reflection.Assembly.Load("App_GlobalResources"))
 
