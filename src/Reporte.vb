@@ -19,7 +19,7 @@ Public Class Reporte
 
 			For Each x As String In str_opt.Split("|")
 				If p_str_opcion.ToString = x.Split(".")(0) Then
-					Return x.Split(".")(1).ToString
+					Return x.Split(".")(1)
 				End If
 			Next
 		End If
@@ -41,11 +41,11 @@ salir:
 	End Function
 
 	Private Shared Function f_str_sitioWeb() As String
-		Dim url As Web.HttpRequest = Current.Request
-		If url.IsSecureConnection Then
-			Return "https://" & url.Url.Host & ":" & url.Url.Port & IIf(url.ApplicationPath = "/", "", url.ApplicationPath)
+		Dim peticion As Web.HttpRequest = Current.Request
+		If peticion.IsSecureConnection Then
+			Return "https://" & peticion.Url.Host & ":" & peticion.Url.Port & IIf(peticion.ApplicationPath = "/", "", peticion.ApplicationPath)
 		Else
-			Return "http://" & url.Url.Host & ":" & url.Url.Port & IIf(url.ApplicationPath = "/", "", url.ApplicationPath)
+			Return "http://" & peticion.Url.Host & ":" & peticion.Url.Port & IIf(peticion.ApplicationPath = "/", "", peticion.ApplicationPath)
 		End If
 	End Function
 
